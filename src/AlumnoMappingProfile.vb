@@ -23,13 +23,13 @@ Friend NotInheritable Class AlumnoMappingProfile
         Dim planEstudio As New PlanEstudio(
         carrera:=carrera,
         plan:=dto.Plan,
-        grado:=dto.Grado,
-        areaEspecializacion:=dto.AreaEspecializacion,
-        modalidadPlan:=dto.IdModalidadPlan,
-        materiasObligatoriasPlan:=dto.MateriasObligatoriasPlan,
-        materiasOptativasPlan:=dto.MateriasOptativasPlan,
-        creditosObligatoriosPlan:=dto.CreditosObligatoriosPlan,
-        creditosOptativosPlan:=dto.CreditosOptativosPlan,
+        ClaveGrado:=dto.Grado,
+        claveAreaEspecializacion:=dto.AreaEspecializacion,
+        IdModalidadPlan:=dto.IdModalidadPlan,
+        MateriasObligatorias:=dto.MateriasObligatoriasPlan,
+        MateriasOptativas:=dto.MateriasOptativasPlan,
+        CreditosObligatorios:=dto.CreditosObligatoriosPlan,
+        CreditosOptativos:=dto.CreditosOptativosPlan,
         regularizacionesPlan:=dto.RegularizacionesPlan,
         regularizacionesMateria:=dto.RegularizacionesMateria)
 
@@ -38,7 +38,7 @@ Friend NotInheritable Class AlumnoMappingProfile
         Return New Alumno(
             claveUnica:=dto.ClaveUnica,
             nombre:=dto.Nombre,
-            planEstudios:=planEstudio,
+            planEstudio:=planEstudio,
             generacion:=dto.Generacion,
             estatus:=dto.Estatus,
             estaDeMovilidad:=dto.EstaDeMovilidad,

@@ -7,6 +7,7 @@ Public Module Enumeradores
     ''' </summary>
     ''' <param name="value">Valor del Enum</param>
     ''' <returns>String con la descripción del Enum</returns>
+    <System.Runtime.CompilerServices.Extension>
     Public Function GetDescription(value As [Enum]) As String
 
         ' The value must be a declared member. For a number with no member, such as 19 cast to

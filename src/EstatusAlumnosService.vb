@@ -33,7 +33,7 @@ Class EstatusAlumnosService
             alumno.NuevoEstatus = Enumeradores.ESTATUSS.INSCRITO_MOVILIDAD
         Else
             ' Validar si el alumno tiene Inscripciones Activas.
-            alumno.NuevoEstatus = If(alumno.TieneInscripciones, Enumeradores.ESTATUSS.INSCRITO, Enumeradores.ESTATUSS.BAJA_TEMPORAL)
+            alumno.NuevoEstatus = If(alumno.TieneInscripciones, Enumeradores.ESTATUSS.INSCRITO, Enumeradores.ESTATUSS.BAJA_TEMPORALL)
         End If
 
         'Validar estatus del alumno y obtener el estatus adecuado.

@@ -1,21 +1,20 @@
 Friend Class RegistroKardexMappingProfile
     ''' <summary>
-    ''' Maps one transcript row. The DTO's Nombre becomes nombreMateria and ClaveTipoExamen
-    ''' becomes the exam type.
+    ''' Maps one transcript row. The DTO's ClaveTipoExamen becomes the exam type.
     ''' </summary>
     Friend Shared Function Map(dto As RegistroKardexDTO) As RegistroKardex
         Dim registro = New RegistroKardex(
                 claveMateria:=dto.ClaveMateria,
-                nombreMateria:=dto.Nombre,
+                Nombre:=dto.Nombre,
                 ciclo:=dto.Ciclo,
                 periodo:=dto.Periodo,
-                tipo:=dto.ClaveTipoExamen,
+                claveTipoExamen:=dto.ClaveTipoExamen,
                 calificacion:=dto.Calificacion,
-                situacion:=dto.EstadoMateria,
+                estadoMateria:=dto.EstadoMateria,
                 numeroOportunidad:=dto.NumeroOportunidad,
-                modalidadSD:=dto.IdModalidadSd,
-                fecha:=dto.FechaActa,
-                examenes:=dto.ExamenesPerimitidos,
+                idModalidadSd:=dto.IdModalidadSd,
+                fechaActa:=dto.FechaActa,
+                examenesPermitidos:=dto.ExamenesPerimitidos,
                 permiteRegularizacion:=dto.PermiteRegularizacion
             )
         Return registro
