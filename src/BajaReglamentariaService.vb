@@ -166,10 +166,10 @@ Friend Class BajaReglamentariaService
     ''' </summary>
     Private Function BajaExcedeRegularizacionesMateria(lRegularizaciones As List(Of Integer), lSegundoOrdinario As HashSet(Of Integer), lAprobadas As HashSet(Of Integer), regularizacionesMateria As Short) As HashSet(Of Integer)
         Return New HashSet(Of Integer)(
-            From regularizacion In lRegularizaciones
+            (From regularizacion In lRegularizaciones
             Group By regularizacion Into g = Group
             Where g.Count >= regularizacionesMateria
-            Select regularizacion).Where(Function(m) lSegundoOrdinario.Contains(m) AndAlso Not lAprobadas.Contains(m)).Select(Function(m) m)
+            Select regularizacion).Where(Function(m) lSegundoOrdinario.Contains(m) AndAlso Not lAprobadas.Contains(m)).Select(Function(m) m))
     End Function
 
     ''' <summary>
@@ -198,20 +198,20 @@ Friend Class BajaReglamentariaService
         ' One kardex row of the subject with PermiteRegularizacion False is enough to include
         ' it.
         Return New HashSet(Of Integer)(
-            From kardexI In kardex
+            (From kardexI In kardex
             Where lTercerOrdinario.Contains(kardexI.ClaveMateria) AndAlso
                   Not lAprobadas.Contains(kardexI.ClaveMateria) AndAlso
                   Not kardexI.PermiteRegularizacion
-            Select kardexI.ClaveMateria).Distinct()
+            Select kardexI.ClaveMateria).Distinct())
     End Function
 
     Private Function BajaMateriasUnExamenReprobadaDosOMas(lSegundoOrdinario As HashSet(Of Integer), lAprobadas As HashSet(Of Integer), kardex As List(Of RegistroKardex)) As HashSet(Of Integer)
         If lSegundoOrdinario Is Nothing OrElse lAprobadas Is Nothing OrElse kardex Is Nothing Then
             Return New HashSet(Of Integer)()
         Else
-            Return New HashSet(Of Integer)(From kardexI In kardex
+            Return New HashSet(Of Integer)((From kardexI In kardex
                                            Where kardexI.ExamenesPerimitidos = 1 AndAlso lSegundoOrdinario.Contains(kardexI.ClaveMateria) AndAlso Not lAprobadas.Contains(kardexI.ClaveMateria)
-                                           Select kardexI.ClaveMateria).Distinct()
+                                           Select kardexI.ClaveMateria).Distinct())
         End If
 
 
