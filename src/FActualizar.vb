@@ -36,6 +36,7 @@ Public Class FActualizar
 
             ManejoControles()
             spcResultado.Panel2Collapsed = True
+            spcResultado.Panel1Collapsed = False
 
         Catch ex As Exception
             ' Any failure while the grid, the cycles or the handlers are set up closes the form.
@@ -144,6 +145,7 @@ Public Class FActualizar
             ' again. Later events find it already collapsed.
             If Not spcResultado.Panel2Collapsed Then
                 spcResultado.Panel2Collapsed = True
+                spcResultado.Panel1Collapsed = False
             End If
 
             lbTotales.Text = progresoProceso.Total
@@ -169,6 +171,7 @@ Public Class FActualizar
         ' enabled again.
         ManejoControles()
         spcResultado.Panel2Collapsed = True
+        spcResultado.Panel1Collapsed = False
     End Sub
 
     Private Sub BtnActualizar_Click(sender As Object, e As EventArgs) Handles btnActualizar.Click
@@ -176,8 +179,10 @@ Public Class FActualizar
             _worker.RunWorkerAsync()
 
             ' In a SplitContainer only one panel can be collapsed, so collapsing the grid panel
-            ' brings back the waiting panel until the first progress arrives.
+            ' brings back the waiting panel until the first progress arrives. Mono does not bring
+            ' the other panel back by itself, so each change here names both panels.
             spcResultado.Panel1Collapsed = True
+            spcResultado.Panel2Collapsed = False
 
             ' This must run after RunWorkerAsync, because IsBusy is only true from then on. That
             ' disables Actualizar and the combo and enables Cancelar.
