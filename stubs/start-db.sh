@@ -3,6 +3,7 @@
 # own (ESCOLAR_PGDATA, /tmp/escolar-pgdata by default), and the database escolar created anew from
 # escolar.sql. Run as root: the server runs as the postgres user.
 set -e
+export PATH="$PATH:$(echo /usr/lib/postgresql/*/bin)"
 aqui=$(cd "$(dirname "$0")" && pwd)
 datos=${ESCOLAR_PGDATA:-/tmp/escolar-pgdata}
 if [ ! -f "$datos/PG_VERSION" ]; then

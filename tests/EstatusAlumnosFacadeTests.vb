@@ -1,0 +1,68 @@
+Imports Calcular_Ciclo_Periodo
+
+''' <summary>
+''' Jobs 3 to 7 through EstatusAlumnosFacade, as FActualizar joins it, on the students of
+''' datos.sql in the stand-in escolar database.
+''' </summary>
+Public Class EstatusAlumnosFacadeTests
+    Private ReadOnly _ciclo As New CicloEscolar With {.Ciclo = "2026-2027", .Periodo = 1}
+    Private ReadOnly _facade As New EstatusAlumnosFacade(Conexion, "015")
+    Private ReadOnly _procesados As New List(Of AlumnoResult)
+    Private _progreso As ProgresoProceso
+
+    Public Sub New()
+        CargaDatos()
+        AddHandler _facade.ProgresoAlumnos, Sub(p)
+                                                _procesados.Add(p.AlumnoProcesado)
+                                                _progreso = p
+                                            End Sub
+    End Sub
+
+    Private Function Procesados() As String()
+        Return _procesados.Select(Function(a) a.ClaveUnica).ToArray()
+    End Function
+
+    <Fact>
+    Sub ElLoteEscribeLosNuevosEstatusYSigueTrasUnError()
+        _facade.ActualizaEstadoAlumnos(_ciclo)
+
+        Assert.Equal({"100001", "100002", "100003", "100004", "100005", "100006"}, Procesados())
+        Dim actuales = Estatus()
+        Assert.Equal({ESTATUSS.BAJA_TEMPORALL, ESTATUSS.INSCRITO_NO_MATERIAS, ESTATUSS.INSCRITO, ESTATUSS.INSCRITO,
+                      ESTATUSS.EGRESADO, ESTATUSS.BAJA_DEFINITIVA_REGLAMENTARIA},
+                     {"100001", "100002", "100003", "100004", "100005", "100006"}.Select(Function(c) actuales(c)).ToArray())
+        Assert.Equal("El plan del alumno no cuenta con una modalidad.", _procesados(2).ErrorMensaje)
+        Assert.Equal({6, 6, 3, 1}, {_progreso.Total, _progreso.Procesados, _progreso.Inscritos, _progreso.Errores})
+        Assert.Equal(ESTATUSS.INSCRITO_NO_MATERIAS, CType(Consulta("SELECT clave_estatus FROM AlumnosBajas WHERE clave_unica = '100002'").Rows(0)(0), ESTATUSS))
+        Assert.StartsWith("Tiene materias con 2 SD", CStr(Consulta("SELECT reporte FROM ReporteBajasReglamentarias WHERE clave_unica = '100006'").Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Sub UnAlumnoPorSuClaveYCiclo()
+        _facade.ActualizaEstadoAlumnos("100004", _ciclo)
+
+        Assert.Equal({"100004"}, Procesados())
+        Assert.Equal(ESTATUSS.INSCRITO, Estatus()("100004"))
+        Assert.Equal(ESTATUSS.INSCRITO, Estatus()("100001"))
+    End Sub
+
+    <Fact>
+    Sub UnAlumnoPorSuCarreraDevuelveSuResultado()
+        Dim resultado = _facade.ActualizaEstadoAlumnos("100005", "101", 2013, 2021, 0, _ciclo)
+
+        Assert.Equal({ESTATUSS.INSCRITO, ESTATUSS.EGRESADO}, {resultado.EstatusOriginal, resultado.NuevoEstatus})
+        Assert.Equal("Sofía León", resultado.Nombre)
+        Assert.Equal(ESTATUSS.EGRESADO, Estatus()("100005"))
+    End Sub
+
+    <Fact>
+    Sub CancelarDetieneElLoteTrasElAlumnoEnCurso()
+        AddHandler _facade.ProgresoAlumnos, Sub(p) _facade.CancelRequested = True
+
+        _facade.ActualizaEstadoAlumnos(_ciclo)
+
+        Assert.Equal({"100001"}, Procesados())
+        Assert.Equal(ESTATUSS.BAJA_TEMPORALL, Estatus()("100001"))
+        Assert.Equal(ESTATUSS.INSCRITO, Estatus()("100002"))
+    End Sub
+End Class
