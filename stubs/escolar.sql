@@ -186,14 +186,18 @@ RETURNS integer LANGUAGE sql AS $$
                 THEN 1 ELSE 0 END
 $$;
 
--- Records the withdrawal from today to the end of a six-month period.
+-- Records the withdrawal, once for its cycle, period and status, from today to the end of a
+-- six-month period.
 CREATE FUNCTION Insertar_AlumnosBajas(clave_unica text, clave_carrera text, clave_plan_estudios integer, generacion integer,
     clave_ciclo_escolar text, periodo integer, estatus integer)
 RETURNS TABLE (insertados integer) LANGUAGE sql AS $$
     WITH insertados AS (
         INSERT INTO AlumnosBajas (clave_unica, clave_carrera, clave_plan_estudios, generacion, fecha_inicio_baja,
                                   fecha_final_baja, clave_estatus, clave_ciclo_escolar, periodo)
-        VALUES ($1, $2, $3, $4, current_date, (current_date + interval '6 months')::date, $7, $5, $6)
+        SELECT $1, $2, $3, $4, current_date, (current_date + interval '6 months')::date, $7, $5, $6
+        WHERE NOT EXISTS (SELECT 1 FROM AlumnosBajas b
+                          WHERE b.clave_unica = $1 AND b.clave_carrera = $2 AND b.clave_plan_estudios = $3
+                            AND b.generacion = $4 AND b.clave_ciclo_escolar = $5 AND b.periodo = $6 AND b.clave_estatus = $7)
         RETURNING 1)
     SELECT count(*)::integer FROM insertados
 $$;
