@@ -46,15 +46,15 @@ Public Class EstatusAlumnosFacade
     Public Function ActualizaEstadoAlumnos(claveUnica As String, carrera As String, plan As Short, generacion As Short, areaEspecializacion As Short, cicloEscolar As CicloEscolar) As AlumnoResult
         CancelRequested = False
         Dim alumnos = _estatusAlumnosService.ObtenerAlumnos(cicloEscolar, claveUnica, carrera, plan, generacion, areaEspecializacion)
-        If (CancelRequested) Then Return Nothing
-        ' An empty result throws here, because only the first student is processed.
+        ' A cancel, or a key and filters that match no student, give no result.
+        If (CancelRequested) OrElse alumnos.Count = 0 Then Return Nothing
+        ' Only the first student is processed.
         Dim alumno = alumnos(0)
         _estatusAlumnosService.ProcesarAlumno(alumno, cicloEscolar)
         Return New AlumnoResult(alumno.ClaveUnica, alumno.Nombre, alumno.PlanEstudio.Carrera, alumno.PlanEstudio.Plan, alumno.EstatusOriginal, alumno.NuevoEstatus, "")
     End Function
 
     Private Sub ProcesarAlumnos(alumnos As List(Of Alumno), cicloEscolar As CicloEscolar)
-        CancelRequested = False
         Dim progreso As New ProgresoProceso(alumnos.Count)
         For Each alumno In alumnos
             ' Checked before each student. A cancel leaves the remaining students unprocessed and

@@ -1,4 +1,6 @@
+Imports System.Threading
 Imports Calcular_Ciclo_Periodo
+Imports Npgsql
 
 ''' <summary>
 ''' Jobs 3 to 7 through EstatusAlumnosFacade, as FActualizar joins it, on the students of
@@ -53,6 +55,7 @@ Public Class EstatusAlumnosFacadeTests
         Assert.Equal({ESTATUSS.INSCRITO, ESTATUSS.EGRESADO}, {resultado.EstatusOriginal, resultado.NuevoEstatus})
         Assert.Equal("Sofía León", resultado.Nombre)
         Assert.Equal(ESTATUSS.EGRESADO, Estatus()("100005"))
+        Assert.Null(_facade.ActualizaEstadoAlumnos("999999", "101", 2013, 2021, 0, _ciclo))
     End Sub
 
     <Fact>
@@ -64,5 +67,25 @@ Public Class EstatusAlumnosFacadeTests
         Assert.Equal({"100001"}, Procesados())
         Assert.Equal(ESTATUSS.BAJA_TEMPORALL, Estatus()("100001"))
         Assert.Equal(ESTATUSS.INSCRITO, Estatus()("100002"))
+    End Sub
+
+    <Fact>
+    Sub CancelarMientrasCarganLosAlumnosNoProcesaNinguno()
+        Using bloqueo As New NpgsqlConnection(Conexion)
+            bloqueo.Open()
+            Dim transaccion = bloqueo.BeginTransaction()
+            Call New NpgsqlCommand("LOCK TABLE AlumnosCarreras", bloqueo).ExecuteNonQuery()
+            Dim corrida = Task.Run(Sub() _facade.ActualizaEstadoAlumnos(_ciclo))
+            ' The run waits on the lock while it loads the students.
+            Do Until CInt(Consulta("SELECT count(*) FROM pg_locks WHERE NOT granted").Rows(0)(0)) > 0
+                Thread.Sleep(10)
+            Loop
+            _facade.CancelRequested = True
+            transaccion.Commit()
+            corrida.Wait()
+        End Using
+
+        Assert.Empty(Procesados())
+        Assert.Equal(ESTATUSS.INSCRITO, Estatus()("100001"))
     End Sub
 End Class
