@@ -42,8 +42,8 @@ Friend Class BajaReglamentariaQuery
     Friend Function InsertarAlumnosMateriaUnica(alumno As Alumno, materia As Integer) As Boolean Implements IBajaReglamentariaQuery.InsertarAlumnosMateriaUnica
         ' The subject key is sent as text.
         Dim result = _repository.InsertarAlumnosMateriaUnicaBD(alumno, CStr(materia))
-        ' Any non-zero result, negative ones included, counts as success.
-        Return result <> 0
+        ' The insert is guarded, so 0 rows means the row is already there, which counts as success.
+        Return result >= 0
     End Function
 
     Friend Function InscripcionesAlumnos(alumno As Alumno, cicloEscolar As CicloEscolar, lMateriasBaja As HashSet(Of Integer)) As List(Of Integer) Implements IBajaReglamentariaQuery.InscripcionesAlumnos

@@ -24,6 +24,22 @@ Public Class EstatusAlumnosFacadeTests
         Return _procesados.Select(Function(a) a.ClaveUnica).ToArray()
     End Function
 
+    ''' <summary>
+    ''' Adds a student who failed twice the one-exam subject 401, sat its single exam (tipo 3) and
+    ''' is enrolled in 401 in the given cycle.
+    ''' </summary>
+    Private Shared Sub AgregaAlumnoDeMateriaUnica(cicloInscripcion As String)
+        Consulta("INSERT INTO AlumnosCarreras (clave_unica, nombre, clave_carrera, clave_plan_estudios, generacion, clave_estatus,
+                                              realizo_pago, materias_obligatorias, materias_optativas)
+                  VALUES ('100007', 'Iván Mora', '101', 2013, 2022, 1, false, 12, 0);
+                  INSERT INTO AlumnosInscripciones VALUES ('100007', '101', 2013, 2022, '" & cicloInscripcion & "', 1, 401, NULL);
+                  INSERT INTO Kardex (clave_unica, cve_carrera, cve_plan_estudios, generacion, clave_materia, nombre_materia, clave_ciclo_escolar,
+                                      periodo, clave_tipo_examen, calificacion, fecha_acta, estado_materia, examenes_permitidos)
+                  VALUES ('100007', '101', 2013, 2022, 401, 'Cálculo', '2024-2025', 1, 1, '5', '2024-12-10', 'R', 1),
+                         ('100007', '101', 2013, 2022, 401, 'Cálculo', '2025-2026', 1, 1, '5', '2025-12-10', 'R', 1),
+                         ('100007', '101', 2013, 2022, 401, 'Cálculo', '2025-2026', 1, 3, '5', '2026-01-20', 'R', 1)")
+    End Sub
+
     <Fact>
     Sub ElLoteEscribeLosNuevosEstatusYSigueTrasUnError()
         _facade.ActualizaEstadoAlumnos(_ciclo)
@@ -56,6 +72,17 @@ Public Class EstatusAlumnosFacadeTests
         Assert.Equal("Sofía León", resultado.Nombre)
         Assert.Equal(ESTATUSS.EGRESADO, Estatus()("100005"))
         Assert.Null(_facade.ActualizaEstadoAlumnos("999999", "101", 2013, 2021, 0, _ciclo))
+    End Sub
+
+    <Fact>
+    Sub LaMateriaUnicaSeGuardaUnaVezYRepetirNoEsError()
+        AgregaAlumnoDeMateriaUnica("2026-2027")
+
+        _facade.ActualizaEstadoAlumnos("100007", _ciclo)
+        _facade.ActualizaEstadoAlumnos("100007", _ciclo)
+
+        Assert.Equal({Nothing, Nothing}, _procesados.Select(Function(a) a.ErrorMensaje).ToArray())
+        Assert.Equal("401", CStr(Consulta("SELECT clave_materia FROM AlumnosMateriaUnica WHERE clave_unica = '100007'").Rows.Cast(Of DataRow)().Single()(0)))
     End Sub
 
     <Fact>
