@@ -140,9 +140,9 @@ Friend Class BajaReglamentariaRepository
     ''' <param name="lMateriasBaja">Lista de HashSet claves de materias</param>
     Friend Function InscripcionesAlumnosBD(alumno As Alumno, cicloEscolar As CicloEscolar, ByVal lMateriasBaja As HashSet(Of Integer)) As DataTable
 
-        ' Returns the enrolled subjects from lMateriasBaja whose revalidation subject has no
-        ' Kardex row for the same student, career, plan, generation, cycle and period; the IS NULL
-        ' test on the left-joined key keeps only the unmatched ones. The keys are written into the
+        ' Returns the subjects from lMateriasBaja enrolled in the cycle and period whose
+        ' revalidation subject has no Kardex row for the same student, career, plan, generation,
+        ' cycle and period; the IS NULL test on the left-joined key keeps only the unmatched ones. The keys are written into the
         ' IN list as integer text, so an empty set produces IN (), which SQL Server rejects.
         Dim query As String = "SELECT AI.clave_materia
                                  FROM AlumnosInscripciones AI
@@ -159,6 +159,8 @@ Friend Class BajaReglamentariaRepository
                                  	AND AI.cve_carrera = @carrera
                                  	AND AI.cve_plan_estudios = @plan
                                  	AND AI.generacion = @generacion
+                                 	AND AI.clave_ciclo_escolar = @ciclo
+                                 	AND AI.periodo = @periodo
                                  	AND K.clave_unica IS NULL"
 
         Dim comandoParametros As New Dictionary(Of String, Object)

@@ -85,6 +85,17 @@ Public Class EstatusAlumnosFacadeTests
         Assert.Equal("401", CStr(Consulta("SELECT clave_materia FROM AlumnosMateriaUnica WHERE clave_unica = '100007'").Rows.Cast(Of DataRow)().Single()(0)))
     End Sub
 
+    <Theory>
+    <InlineData("2026-2027", 1)>
+    <InlineData("2025-2026", 0)>
+    Sub SoloLaInscripcionDelCicloEsSolicitudDeTercerIntento(cicloInscripcion As String, condicionados As Integer)
+        AgregaAlumnoDeMateriaUnica(cicloInscripcion)
+
+        _facade.ActualizaEstadoAlumnos("100007", _ciclo)
+
+        Assert.Equal(condicionados, CInt(Consulta($"SELECT count(*) FROM AlumnosBajas WHERE clave_estatus = {CInt(ESTATUSS.INSCRITO_CONDICIONADO)}").Rows(0)(0)))
+    End Sub
+
     <Fact>
     Sub CancelarDetieneElLoteTrasElAlumnoEnCurso()
         AddHandler _facade.ProgresoAlumnos, Sub(p) _facade.CancelRequested = True
