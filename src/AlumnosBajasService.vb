@@ -100,6 +100,7 @@ Friend Class AlumnosBajasService
         If Not resultado Then
             Throw New ErrorEstatusAlumnoException(alumno.ClaveUnica, "Ocurrió un error al insertar el registro de alumnos bajas.")
         End If
+        Return resultado
 
     End Function
 
@@ -118,6 +119,7 @@ Friend Class AlumnosBajasService
         If Not yaSePoneActivo Then
             Throw New ErrorEstatusAlumnoException(alumno.ClaveUnica, "Ocurrió un error al eliminar el registro de alumnos bajas.")
         End If
+        Return yaSePoneActivo
 
     End Function
 
