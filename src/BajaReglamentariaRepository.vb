@@ -142,8 +142,9 @@ Friend Class BajaReglamentariaRepository
 
         ' Returns the subjects from lMateriasBaja enrolled in the cycle and period whose
         ' revalidation subject has no Kardex row for the same student, career, plan, generation,
-        ' cycle and period; the IS NULL test on the left-joined key keeps only the unmatched ones. The keys are written into the
-        ' IN list as integer text, so an empty set produces IN (), which SQL Server rejects.
+        ' cycle and period; the IS NULL test on the left-joined key keeps only the unmatched ones.
+        ' The keys are written into the IN list as integer text, so an empty set produces IN (),
+        ' which SQL Server rejects.
         Dim query As String = "SELECT AI.clave_materia
                                  FROM AlumnosInscripciones AI
                                  LEFT JOIN Kardex K ON K.clave_materia = AI.clave_materia_revalidacion_normal
