@@ -57,7 +57,7 @@ Friend Class BajaReglamentariaService
             If EvaluarBajaReprobadaDosVeces(alumno, cicloEscolar, lmateriasUnicas, lMateriaBajas, "Tiene materias de 1 examen reprobada 2 veces") Then Return True
 
 
-            '[Reg] No tiene baja, se elimina registros anteriores si hay
+            'No tiene baja, se elimina registros anteriores si hay
             _query.EliminaReporteBaja(alumno.ClaveUnica)
             Return False
 
@@ -93,8 +93,8 @@ Friend Class BajaReglamentariaService
                 _alumnosBajasService.InsertaAlumnosBajas(alumno, cicloEscolar, Enumeradores.ESTATUSS.INSCRITO_CONDICIONADO)
             End If
 
-            '[500] Validacion para material unica
-            If _facultad = "015" Then
+            'Validacion para materia unica
+            If _facultad = FacultadesHelper.HABITAT Then
                 InsertarAlumnosMateriaUnica(alumno, lmateriasUnicas)
             Else
                 Dim reportebaja = GenerarReporte(alumno.Kardex, lMateriasBaja, mensaje)
@@ -127,7 +127,7 @@ Friend Class BajaReglamentariaService
     Private Function GetOrdinarios(kardex As List(Of RegistroKardex)) As List(Of Integer)
         ' In faculty "020", only ordinary rows with IdModalidadSd = 4 are counted.
         Return (From kardexI In kardex
-                Where kardexI.ClaveTipoExamen = 1 AndAlso (_facultad <> "020" OrElse kardexI.IdModalidadSd = 4)
+                Where kardexI.ClaveTipoExamen = 1 AndAlso (_facultad <> FacultadesHelper.DERECHO OrElse kardexI.IdModalidadSd = 4)
                 Select kardexI.ClaveMateria).ToList()
     End Function
 
