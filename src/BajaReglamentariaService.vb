@@ -35,7 +35,7 @@ Friend Class BajaReglamentariaService
             ' from a set. For example, a subject with 2 attended regularizations and 3
             ' ordinaries counts 3.
             Dim lRegularizaciones = GetRegularizaciones(alumno.Kardex, lTercerOrdinario)
-            Dim lmateriasUnicas As HashSet(Of Integer) = GetMateriasUnicas(alumno.Kardex, lSegundoOrdinario)
+            Dim lMateriasUnicas As HashSet(Of Integer) = GetMateriasUnicas(alumno.Kardex, lSegundoOrdinario)
 
             ' This runs before the rules, so the count of subjects with 3 or more ordinaries
             ' is stored even when no report results.
@@ -54,7 +54,7 @@ Friend Class BajaReglamentariaService
             If EvaluarBaja(alumno, lMateriaBajas, "Tiene materias con 2 SD") Then Return True
 
             lMateriaBajas = BajaMateriasUnExamenReprobadaDosOMas(lSegundoOrdinario, lAprobadas, alumno.Kardex)
-            If EvaluarBajaReprobadaDosVeces(alumno, cicloEscolar, lmateriasUnicas, lMateriaBajas, "Tiene materias de 1 examen reprobada 2 veces") Then Return True
+            If EvaluarBajaReprobadaDosVeces(alumno, cicloEscolar, lMateriasUnicas, lMateriaBajas, "Tiene materias de 1 examen reprobada 2 veces") Then Return True
 
 
             'No tiene baja, se elimina registros anteriores si hay
@@ -85,7 +85,7 @@ Friend Class BajaReglamentariaService
     ''' For faculty "015" no report is written and False is returned even when subjects match.
     ''' The caller then goes on to delete earlier reports.
     ''' </summary>
-    Private Function EvaluarBajaReprobadaDosVeces(alumno As Alumno, cicloEscolar As CicloEscolar, lmateriasUnicas As HashSet(Of Integer), lMateriasBaja As HashSet(Of Integer), mensaje As String) As Boolean
+    Private Function EvaluarBajaReprobadaDosVeces(alumno As Alumno, cicloEscolar As CicloEscolar, lMateriasUnicas As HashSet(Of Integer), lMateriasBaja As HashSet(Of Integer), mensaje As String) As Boolean
         If lMateriasBaja.Any Then
 
             ' The conditional-enrolment flag is set in every faculty, before the "015" branch.
@@ -95,7 +95,7 @@ Friend Class BajaReglamentariaService
 
             'Validacion para materia unica
             If _facultad = FacultadesHelper.HABITAT Then
-                InsertarAlumnosMateriaUnica(alumno, lmateriasUnicas)
+                InsertarAlumnosMateriaUnica(alumno, lMateriasUnicas)
             Else
                 Dim reportebaja = GenerarReporte(alumno.Kardex, lMateriasBaja, mensaje)
                 _query.InsertaReporteBaja(alumno.ClaveUnica, reportebaja)
@@ -150,13 +150,13 @@ Friend Class BajaReglamentariaService
                 Select kardexI.ClaveMateria)
     End Function
 
-    Private Function GetRegularizaciones(kardex As List(Of RegistroKardex), TercerOrdinario As IEnumerable(Of Integer)) As List(Of Integer)
+    Private Function GetRegularizaciones(kardex As List(Of RegistroKardex), lTercerOrdinario As IEnumerable(Of Integer)) As List(Of Integer)
         ' Only regularizations the student actually sat are counted.
-        Dim regularziaciones As IEnumerable(Of Integer) = (From kardexI In kardex
+        Dim regularizaciones As IEnumerable(Of Integer) = (From kardexI In kardex
                                                            Where (kardexI.ClaveTipoExamen = 4 AndAlso kardexI.PresentoExamen)
                                                            Select kardexI.ClaveMateria)
 
-        Return regularziaciones.Concat(TercerOrdinario).ToList()
+        Return regularizaciones.Concat(lTercerOrdinario).ToList()
     End Function
 
     ''' <summary>
@@ -169,7 +169,7 @@ Friend Class BajaReglamentariaService
             (From regularizacion In lRegularizaciones
             Group By regularizacion Into g = Group
             Where g.Count >= regularizacionesMateria
-            Select regularizacion).Where(Function(m) lSegundoOrdinario.Contains(m) AndAlso Not lAprobadas.Contains(m)).Select(Function(m) m))
+            Select regularizacion).Where(Function(m) lSegundoOrdinario.Contains(m) AndAlso Not lAprobadas.Contains(m)))
     End Function
 
     ''' <summary>
@@ -178,17 +178,17 @@ Friend Class BajaReglamentariaService
     ''' entries with one unpassed subject report all of their subjects.
     ''' </summary>
     Private Function BajaExcedeRegularizacionesPlan(lRegularizaciones As List(Of Integer), lAprobadas As HashSet(Of Integer), regularizacionesPlan As Short) As HashSet(Of Integer)
-        Dim associationX = New HashSet(Of Integer)()
+        Dim materiasBaja = New HashSet(Of Integer)()
 
         If lRegularizaciones Is Nothing OrElse lAprobadas Is Nothing Then Return New HashSet(Of Integer)()
 
         ' The Any over an empty list is False, so a count above a negative limit alone never
         ' triggers.
         If lRegularizaciones.Count > regularizacionesPlan AndAlso lRegularizaciones.Any(Function(regularizacion) Not lAprobadas.Contains(regularizacion)) Then
-            associationX = New HashSet(Of Integer)(lRegularizaciones.Select(Function(r) r))
+            materiasBaja = New HashSet(Of Integer)(lRegularizaciones)
         End If
 
-        Return associationX
+        Return materiasBaja
     End Function
 
     Private Function BajaMateriasSinReguReprobadasTresOMas(lTercerOrdinario As HashSet(Of Integer), lAprobadas As HashSet(Of Integer), kardex As List(Of RegistroKardex)) As HashSet(Of Integer)
@@ -244,11 +244,11 @@ Friend Class BajaReglamentariaService
         Return lMateriasBaja.All(Function(m) lInscripciones.Contains(m))
     End Function
 
-    Private Sub InsertarAlumnosMateriaUnica(alumno As Alumno, lmateriasUnicas As HashSet(Of Integer))
+    Private Sub InsertarAlumnosMateriaUnica(alumno As Alumno, lMateriasUnicas As HashSet(Of Integer))
 
         ' An insert that fails stops the loop, and the rows already inserted are not undone
         ' here.
-        For Each item In lmateriasUnicas
+        For Each item In lMateriasUnicas
             If Not _query.InsertarAlumnosMateriaUnica(alumno, item) Then
                 Throw New ErrorEstatusAlumnoException(alumno.ClaveUnica, "No se pudieron insertar los registros de materia única.")
             End If
