@@ -23,7 +23,7 @@ Friend Class AlumnosBajasRepository
                                     generacion = @generacion;"
 
 
-        Dim espacios As Dictionary(Of String, Object) = New Dictionary(Of String, Object) From {
+        Dim comandoParametros As New Dictionary(Of String, Object) From {
                 {"@claveUnica", alumno.ClaveUnica},
                 {"@estatus", estatus},
                 {"@fechaInicio", alumno.Baja.FechaInicioBaja},
@@ -33,14 +33,12 @@ Friend Class AlumnosBajasRepository
                 {"@generacion", alumno.Generacion}
             }
 
-        Dim result = _consultor.Ejecutar(
+        ' Callers treat only exactly 1 as success.
+        Return _consultor.Ejecutar(
             consulta:=query,
             selectPersonalizado:=False,
             tipoResultado:=SqlHelper.Enumeradores.TipoResultado.IntReturn,
-            parametros:=espacios)
-
-        ' Callers treat only exactly 1 as success.
-        Return CInt(result)
+            parametros:=comandoParametros)
 
     End Function
 
@@ -52,7 +50,7 @@ Friend Class AlumnosBajasRepository
         Dim query = "Insertar_AlumnosBajas"
 
 
-        Dim espacios As Dictionary(Of String, Object) = New Dictionary(Of String, Object) From {
+        Dim comandoParametros As New Dictionary(Of String, Object) From {
                 {"@clave_unica", alumno.ClaveUnica},
                 {"@clave_carrera", alumno.PlanEstudio.Carrera.Clave},
                 {"@clave_plan_estudios", alumno.PlanEstudio.Plan},
@@ -62,16 +60,13 @@ Friend Class AlumnosBajasRepository
                 {"@estatus", estatus}
             }
 
-        ' DirectCast throws if the call returns something other than a DataTable. Nothing
+        ' The conversion throws if the call returns something other than a DataTable. Nothing
         ' passes through and fails later in the caller at Rows.
-        Dim result As DataTable = DirectCast(_consultor.Ejecutar(
+        Return _consultor.Ejecutar(
             consulta:=query,
             selectPersonalizado:=True,
             tipoResultado:=SqlHelper.Enumeradores.TipoResultado.ReturnDataTable,
-            parametros:=espacios), DataTable)
-
-
-        Return result
+            parametros:=comandoParametros)
 
     End Function
 

@@ -35,8 +35,7 @@ Friend Class BajaReglamentariaQuery
     ''' Returns the repository result as is, with no check on it.
     ''' </summary>
     Friend Function Actualiza3erOrdinario(alumno As Alumno, valor As Short) As Object Implements IBajaReglamentariaQuery.Actualiza3erOrdinario
-        Dim result = _repository.Actualiza3erOrdinarioBD(alumno, valor)
-        Return result
+        Return _repository.Actualiza3erOrdinarioBD(alumno, valor)
     End Function
 
     Friend Function InsertarAlumnosMateriaUnica(alumno As Alumno, materia As Integer) As Boolean Implements IBajaReglamentariaQuery.InsertarAlumnosMateriaUnica

@@ -34,9 +34,7 @@ Friend Class BajaReglamentariaRepository
         comandoParametros.Add("@claveMateria", reporteBaja.ClaveMateria)
         comandoParametros.Add("@fechaActa", reporteBaja.FechaActa)
 
-        Dim resultado As Integer = _consultor.Ejecutar(query, False, SqlHelper.Enumeradores.TipoResultado.EscalarSinNulo, comandoParametros)
-
-        Return resultado
+        Return _consultor.Ejecutar(query, False, SqlHelper.Enumeradores.TipoResultado.EscalarSinNulo, comandoParametros)
     End Function
 
     ''' <summary>
@@ -52,9 +50,7 @@ Friend Class BajaReglamentariaRepository
         Dim comandoParametros As New Dictionary(Of String, Object)
         comandoParametros.Add("@claveUnica", claveUnica)
 
-        Dim resultado As Integer = _consultor.Ejecutar(query, False, SqlHelper.Enumeradores.TipoResultado.EscalarSinNulo, comandoParametros)
-
-        Return resultado
+        Return _consultor.Ejecutar(query, False, SqlHelper.Enumeradores.TipoResultado.EscalarSinNulo, comandoParametros)
     End Function
 
     ''' <summary>
@@ -73,9 +69,7 @@ Friend Class BajaReglamentariaRepository
         comandoParametros.Add("@clave_unica", claveUnica)
         comandoParametros.Add("@reporte", reporteBaja.ToString())
 
-        Dim dt As DataTable = _consultor.Ejecutar(sp, True, SqlHelper.Enumeradores.TipoResultado.Tabla, comandoParametros)
-
-        Return dt
+        Return _consultor.Ejecutar(sp, True, SqlHelper.Enumeradores.TipoResultado.Tabla, comandoParametros)
     End Function
 
     ''' <summary>
@@ -97,9 +91,7 @@ Friend Class BajaReglamentariaRepository
         comandoParametros.Add("@generacion", alumno.Generacion)
         comandoParametros.Add("@valor", valor)
 
-        Dim resultado As Integer = _consultor.Ejecutar(sp, True, SqlHelper.Enumeradores.TipoResultado.EscalarSinNulo, comandoParametros)
-
-        Return resultado
+        Return _consultor.Ejecutar(sp, True, SqlHelper.Enumeradores.TipoResultado.EscalarSinNulo, comandoParametros)
     End Function
 
     Friend Function InsertarAlumnosMateriaUnicaBD(ByVal alumno As Alumno, ByVal claveMateria As String) As Integer
@@ -128,8 +120,7 @@ Friend Class BajaReglamentariaRepository
 		comandoParametros.Add("@clave_plan_estudios", alumno.PlanEstudio.Plan)
 		comandoParametros.Add("@clave_materia", claveMateria)
 
-		Dim resultado As Integer = _consultor.Ejecutar(query, False, SqlHelper.Enumeradores.TipoResultado.EscalarSinNulo, comandoParametros)
-		Return resultado
+		Return _consultor.Ejecutar(query, False, SqlHelper.Enumeradores.TipoResultado.EscalarSinNulo, comandoParametros)
 	End Function
 
     ''' <summary>
@@ -172,9 +163,7 @@ Friend Class BajaReglamentariaRepository
         comandoParametros.Add("@ciclo", cicloEscolar.Ciclo)
         comandoParametros.Add("@periodo", cicloEscolar.Periodo)
 
-        Dim dt As DataTable = _consultor.Ejecutar(query, False, SqlHelper.Enumeradores.TipoResultado.Tabla, comandoParametros)
-
-        Return dt
+        Return _consultor.Ejecutar(query, False, SqlHelper.Enumeradores.TipoResultado.Tabla, comandoParametros)
     End Function
 
 End Class

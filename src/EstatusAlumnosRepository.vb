@@ -55,9 +55,7 @@ Friend Class EstatusAlumnosRepository
             comandoParametros.Add("@area_especializacion", areaEspecializacion)
         End If
 
-        Dim dt As DataTable = _consultor.Ejecutar(cmd, True, SqlHelper.Enumeradores.TipoResultado.Tabla, comandoParametros)
-
-        Return dt
+        Return _consultor.Ejecutar(cmd, True, SqlHelper.Enumeradores.TipoResultado.Tabla, comandoParametros)
     End Function
 
     ''' <summary>
@@ -99,9 +97,7 @@ Friend Class EstatusAlumnosRepository
             comandoParametros.Add("@area_especializacion", areaEspecializacion)
         End If
 
-        Dim dt As DataTable = _consultor.Ejecutar(sp, True, SqlHelper.Enumeradores.TipoResultado.Tabla, comandoParametros)
-
-        Return dt
+        Return _consultor.Ejecutar(sp, True, SqlHelper.Enumeradores.TipoResultado.Tabla, comandoParametros)
     End Function
 
     ''' <summary>
@@ -143,9 +139,7 @@ Friend Class EstatusAlumnosRepository
             comandoParametros.Add("@area_especializacion", areaEspecializacion)
         End If
 
-        Dim dt As DataTable = _consultor.Ejecutar(sp, True, SqlHelper.Enumeradores.TipoResultado.Tabla, comandoParametros)
-
-        Return dt
+        Return _consultor.Ejecutar(sp, True, SqlHelper.Enumeradores.TipoResultado.Tabla, comandoParametros)
     End Function
 
     ''' <summary>
@@ -166,9 +160,7 @@ Friend Class EstatusAlumnosRepository
         comandoParametros.Add("@generacion", alumno.Generacion)
         comandoParametros.Add("@estatus_ahora", alumno.NuevoEstatus)
 
-        Dim resultado As Integer = _consultor.Ejecutar(sp, True, SqlHelper.Enumeradores.TipoResultado.EscalarSinNulo, comandoParametros)
-
-        Return resultado
+        Return _consultor.Ejecutar(sp, True, SqlHelper.Enumeradores.TipoResultado.EscalarSinNulo, comandoParametros)
     End Function
 
 End Class

@@ -116,8 +116,7 @@ Class EstatusAlumnosService
     End Function
 
     Private Function ValidarEstatusBajas(alumno As Alumno, cicloEscolar As CicloEscolar)
-        Dim resultado = _alumnosBajasService.ValidarBaja(alumno, cicloEscolar)
-        Return resultado
+        Return _alumnosBajasService.ValidarBaja(alumno, cicloEscolar)
     End Function
 
     Private Function ValidaBajaReglamentaria(alumno As Alumno, cicloEscolar As CicloEscolar)

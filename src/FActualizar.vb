@@ -105,8 +105,6 @@ Public Class FActualizar
 
 
     Private Sub InsertarRenglon(alumno As AlumnoResult)
-        Dim dr As DataRow = Nothing
-
         Dim renglon As Integer = dgvAlumnos.Rows.Add()
 
         dgvAlumnos.Rows(renglon).Cells("clave_unica").Value = alumno.ClaveUnica

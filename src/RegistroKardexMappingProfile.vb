@@ -3,7 +3,7 @@ Friend Class RegistroKardexMappingProfile
     ''' Maps one transcript row. The DTO's ClaveTipoExamen becomes the exam type.
     ''' </summary>
     Friend Shared Function Map(dto As RegistroKardexDTO) As RegistroKardex
-        Dim registro = New RegistroKardex(
+        Return New RegistroKardex(
                 claveMateria:=dto.ClaveMateria,
                 Nombre:=dto.Nombre,
                 ciclo:=dto.Ciclo,
@@ -17,7 +17,6 @@ Friend Class RegistroKardexMappingProfile
                 examenesPermitidos:=dto.ExamenesPerimitidos,
                 permiteRegularizacion:=dto.PermiteRegularizacion
             )
-        Return registro
     End Function
 
     ''' <summary>
