@@ -12,7 +12,7 @@ Friend Class AlumnosBajasService
     ''' <summary>
     ''' {0} receives the ToString of the student's existing dismissal record.
     ''' </summary>
-    Private Const CADENA_NO_CONTIENE_VERIFICACION_Y_VARIAS_BAJAS As String = "Se tiene una baja registrada pero tiene materias inscritas. {0}"
+    Private Const CADENA_BAJA_CON_MATERIAS_INSCRITAS As String = "Se tiene una baja registrada pero tiene materias inscritas. {0}"
 
     Public Sub New(query As IAlumnosBajasQuery, facultad As String)
         _query = query
@@ -61,7 +61,7 @@ Friend Class AlumnosBajasService
                 ' A dismissal status other than enrolled or new admission, together with enrolled
                 ' subjects, stops this student with an exception.
                 If tieneInscripciones Then
-                    Dim bajaErr As String = String.Format(CADENA_NO_CONTIENE_VERIFICACION_Y_VARIAS_BAJAS, alumno.Baja.ToString)
+                    Dim bajaErr As String = String.Format(CADENA_BAJA_CON_MATERIAS_INSCRITAS, alumno.Baja.ToString)
                     Throw New ErrorEstatusAlumnoException(alumno.ClaveUnica, bajaErr)
                 End If
             End If

@@ -210,7 +210,7 @@ Friend Class BajaReglamentariaService
             Return New HashSet(Of Integer)()
         Else
             Return New HashSet(Of Integer)((From kardexI In kardex
-                                           Where kardexI.ExamenesPerimitidos = 1 AndAlso lSegundoOrdinario.Contains(kardexI.ClaveMateria) AndAlso Not lAprobadas.Contains(kardexI.ClaveMateria)
+                                           Where kardexI.ExamenesPermitidos = 1 AndAlso lSegundoOrdinario.Contains(kardexI.ClaveMateria) AndAlso Not lAprobadas.Contains(kardexI.ClaveMateria)
                                            Select kardexI.ClaveMateria).Distinct())
         End If
 

@@ -77,7 +77,7 @@ Friend Class EstatusAlumnosQuery
 
             ' Must use the same four fields as AgruparBajas and AgruparKardex or the lookups
             ' miss. CLng throws if ClaveUnica is not numeric.
-            Dim beta As New AlumnoKey With {
+            Dim llave As New AlumnoKey With {
                 .ClaveUnica = CLng(dtoAlumno.ClaveUnica),
                 .Carrera = dtoAlumno.Carrera,
                 .Plan = dtoAlumno.Plan,
@@ -86,14 +86,14 @@ Friend Class EstatusAlumnosQuery
 
             ' When no row matches, Baja and Kardex keep whatever the Alumno constructor gave
             ' them.
-            If bajasPorAlumno.ContainsKey(beta) Then
+            If bajasPorAlumno.ContainsKey(llave) Then
 
-                alumno.Baja = BajaAlumnoMappingProfile.Map(bajasPorAlumno(beta))
+                alumno.Baja = BajaAlumnoMappingProfile.Map(bajasPorAlumno(llave))
             End If
 
-            If kardexPorAlumno.ContainsKey(beta) Then
+            If kardexPorAlumno.ContainsKey(llave) Then
 
-                alumno.Kardex = RegistroKardexMappingProfile.MapList(kardexPorAlumno(beta))
+                alumno.Kardex = RegistroKardexMappingProfile.MapList(kardexPorAlumno(llave))
             End If
 
             resultado.Add(alumno)

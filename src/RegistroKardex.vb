@@ -9,7 +9,7 @@ Public Class RegistroKardex
     Friend Property NumeroOportunidad As Short
     Friend Property IdModalidadSd As Short
     Friend Property FechaActa As Date
-    Friend Property ExamenesPerimitidos As Short
+    Friend Property ExamenesPermitidos As Short
     Friend Property PermiteRegularizacion As Boolean
 
     Public Sub New()
@@ -31,7 +31,7 @@ Public Class RegistroKardex
         Me.NumeroOportunidad = CShort(numeroOportunidad.Trim)
         Me.IdModalidadSd = CShort(idModalidadSd.Trim)
         Me.FechaActa = fechaActa
-        Me.ExamenesPerimitidos = examenesPermitidos
+        Me.ExamenesPermitidos = examenesPermitidos
         Me.PermiteRegularizacion = permiteRegularizacion
     End Sub
     Friend ReadOnly Property Aprobada

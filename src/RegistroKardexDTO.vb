@@ -37,7 +37,7 @@ Friend Class RegistroKardexDTO
     <MapFrom("id_modalidad_sd")>
     Public Property IdModalidadSd As Short
     <MapFrom("examenes_permitidos")>
-    Public Property ExamenesPerimitidos As Short
+    Public Property ExamenesPermitidos As Short
     <MapFrom("permite_regularizacion")>
     Public Property PermiteRegularizacion As Boolean
 End Class

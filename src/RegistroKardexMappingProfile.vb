@@ -14,7 +14,7 @@ Friend Class RegistroKardexMappingProfile
                 numeroOportunidad:=dto.NumeroOportunidad,
                 idModalidadSd:=dto.IdModalidadSd,
                 fechaActa:=dto.FechaActa,
-                examenesPermitidos:=dto.ExamenesPerimitidos,
+                examenesPermitidos:=dto.ExamenesPermitidos,
                 permiteRegularizacion:=dto.PermiteRegularizacion
             )
     End Function
